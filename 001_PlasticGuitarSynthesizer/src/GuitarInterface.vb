@@ -33,16 +33,16 @@ Public Class GuitarInterface
         ' Add any initialization after the InitializeComponent() call.
         Beeper.SetFrequency(tsGuitar.Note, tsGuitar.Octave)
 
-        If InputDevice.k.InstanceName.Contains("Guitar Hero") Then
-            If InputDevice.k.InstanceName.Contains("Guitar Hero5") Then
-                Guitar = New GuitarMap.Guitars.GuitarHero5(New Microsoft.DirectX.DirectInput.Device(InputDevice.k.InstanceGuid))
+        If InputDevice.Instance.InstanceName.Contains("Guitar Hero") Then
+            If InputDevice.Instance.InstanceName.Contains("Guitar Hero5") Then
+                Guitar = New GuitarMap.Guitars.GuitarHero5(New Microsoft.DirectX.DirectInput.Device(InputDevice.Instance.InstanceGuid))
             Else
-                Guitar = New GuitarMap.Guitars.GuitarHero(New Microsoft.DirectX.DirectInput.Device(InputDevice.k.InstanceGuid))
+                Guitar = New GuitarMap.Guitars.GuitarHero(New Microsoft.DirectX.DirectInput.Device(InputDevice.Instance.InstanceGuid))
             End If
             grbSolo.Visible = False
             Me.Height = Me.Height - grbSolo.Height
         Else
-            Guitar = New GuitarMap.Guitars.RockBand(New Microsoft.DirectX.DirectInput.Device(InputDevice.k.InstanceGuid))
+            Guitar = New GuitarMap.Guitars.RockBand(New Microsoft.DirectX.DirectInput.Device(InputDevice.Instance.InstanceGuid))
             With CType(Guitar, GuitarMap.Guitars.RockBand)
                 AddHandler .OnSwitchIndexChanged, AddressOf Guitar_OnSwitchIndexChanged
             End With
@@ -83,12 +83,12 @@ Public Class GuitarInterface
 
     Private Sub Guitar_OnButtonUpDown(ByVal Button As Button_Type) Handles Guitar.OnButtonPress, Guitar.OnButtonRelease
         Select Case Button
-            Case Button_Type.Green_Chord To Button_Type.Orange_Chord 'One of Guitar Hero's chord buttons
+            Case Button_Type.Green To Button_Type.Orange 'One of Guitar Hero's chord buttons
                 Dim ChordOffset As Integer = _
                 Sum( _
                     ToArray( _
                         From B As Button_Type In Guitar.GetButtons.Where( _
-                            Function(B As Button_Type) (B >= Button_Type.Green_Chord And B <= Button_Type.Orange_Chord) _
+                            Function(B As Button_Type) (B >= Button_Type.Green And B <= Button_Type.Orange) _
                             )
                         Select CInt(B) _
                     ) _
@@ -115,9 +115,9 @@ Public Class GuitarInterface
 
     Private Sub Guitar_OnButtonDown(ByVal Button As Button_Type) Handles Guitar.OnButtonPress
         Select Case Button
-            Case Button_Type.Blue_SquareWave
+            Case Button_Type.Blue
                 chkSquareWave.Checked = Not chkSquareWave.Checked
-            Case Button_Type.Red_Star, Button_Type.Orange
+            Case Button_Type.StarPower, Button_Type.Orange
                 chkAutoPlay.Checked = Not chkAutoPlay.Checked
         End Select
     End Sub
