@@ -31,6 +31,7 @@ Partial Public Class PlasticGuitarSynthesizer
             InputDevices.Add(New InputDevice With {.Instance = objDevice, .Number = n})
 
         Next
+        DeviceCheck.Start()
         RefreshControllers()
 
     End Sub
@@ -43,14 +44,15 @@ Partial Public Class PlasticGuitarSynthesizer
             deviceNow.Add(objDevice.InstanceGuid)
 
             If Not (From i In InputDevices Select i.Instance.InstanceGuid).Contains(objDevice.InstanceGuid) Then
-                ' Max + 1 gives a number no listed device has, e.g. numbers 1 and 3 give 4.
-                Dim newNumber As Integer = (From i In InputDevices Select i.Number).Max + 1
+                ' Max + 1 gives a number no listed device has, e.g. numbers 1 and 3 give 4; with none
+                ' listed, 1.
+                Dim newNumber As Integer = (From i In InputDevices Select i.Number).DefaultIfEmpty.Max + 1
 
                 InputDevices.Add(New InputDevice With {.Instance = objDevice, .Number = newNumber})
 
             End If
         Next
-        For Each i As InputDevice In From id As InputDevice In InputDevices Where Not deviceNow.Contains(id.Instance.InstanceGuid)
+        For Each i As InputDevice In (From id As InputDevice In InputDevices Where Not deviceNow.Contains(id.Instance.InstanceGuid)).ToList
             InputDevices.Remove(i)
 
         Next
