@@ -11,6 +11,9 @@ Public MustInherit Class Driver
     ''' A controller's state at rest: no button, hat centred, Z 0, Rz 32767.
     ''' </summary>
     Protected Const Rest As String = "  0000000000000  -1  0  32767"
+    Protected Const GH As String = "Guitar Hero for PlayStation 3"
+    Protected Const GH5 As String = "Guitar Hero5 for PlayStation 3"
+    Protected Const RB As String = "Harmonix Guitar"
 
     Private ReadOnly Joysticks As String = Path.GetTempFileName()
     Private ReadOnly Output As TextWriter = Console.Out
@@ -22,8 +25,13 @@ Public MustInherit Class Driver
         Console.SetOut(SoundOut)
     End Sub
 
+    ''' <summary>
+    ''' Writes the controllers file aside and renames it over, so that no poll reads it half
+    ''' written.
+    ''' </summary>
     Protected Sub Controllers(ParamArray Lines() As String)
-        File.WriteAllLines(Joysticks, Lines)
+        File.WriteAllLines(Joysticks & ".new", Lines)
+        File.Replace(Joysticks & ".new", Joysticks, Nothing)
     End Sub
 
     ''' <summary>
@@ -58,11 +66,19 @@ Public MustInherit Class Driver
     ''' <summary>
     ''' Shows the main form, presses Launch and gives the guitar window it opened.
     ''' </summary>
-    Protected Shared Function Launch() As Program.GuitarInterface
+    Protected Function Launch() As Program.GuitarInterface
         Main.Show()
         Main.btnLaunch.PerformClick()
         Pump(0.1)
+        Forget()
         Return Application.OpenForms.OfType(Of Program.GuitarInterface).Last()
+    End Function
+
+    ''' <summary>
+    ''' The guitar mapping that a guitar window made for its controller.
+    ''' </summary>
+    Protected Shared Function Guitar(ByVal Window As Program.GuitarInterface) As Object
+        Return GetType(Program.GuitarInterface).GetField("_Guitar", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Window)
     End Function
 
     ''' <summary>
@@ -96,19 +112,26 @@ Public MustInherit Class Driver
     End Function
 
     ''' <summary>
-    ''' The lines the sound stand-in printed since the last call.
+    ''' The lines the sound stand-in printed since the last Forget, without its "DirectSound: ".
     ''' </summary>
-    Protected Function Heard() As String
+    Protected Function Heard() As String()
         SyncLock SoundOut
-            Heard = Sound.ToString()
-            Sound.GetStringBuilder().Clear()
+            Return Sound.ToString().Replace("DirectSound: ", "").Split(New Char() {ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
         End SyncLock
     End Function
+
+    Protected Sub Forget()
+        SyncLock SoundOut
+            Sound.GetStringBuilder().Clear()
+        End SyncLock
+    End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each Open In Application.OpenForms.Cast(Of Form).Reverse().ToList()
             Open.Close()
         Next
+        ' Lets a tone still playing stop here rather than in the next test's hearing.
+        Pump(0.3)
         Console.SetOut(Output)
         File.Delete(Joysticks)
     End Sub

@@ -10,7 +10,7 @@ Public Class ProgramTests
 
     <Fact>
     Public Sub StartListsEachControllerAndLaunchOpensItsWindow()
-        Controllers("Guitar Hero for PlayStation 3" & Rest, "Harmonix Guitar" & Rest)
+        Controllers(GH & Rest, RB & Rest)
         Dim Seen As String() = Nothing, LaunchEnabled As Boolean, Title As String = Nothing
         Dim Ticker As New Timer With {.Interval = 200}
         AddHandler Ticker.Tick,
@@ -35,7 +35,7 @@ Public Class ProgramTests
         Controllers()
         ' Retry once a controller is connected, then Cancel the next box: the second start's, or a
         ' second one of the first start should Retry not find the controller.
-        Answer("No Controller", Sub(Box) Controllers("Harmonix Guitar" & Rest), "Retry", "Cancel")
+        Answer("No Controller", Sub(Box) Controllers(RB & Rest), "Retry", "Cancel")
         Main.Show()
         Assert.Equal({"Guitar 1 (Harmonix Guitar)"}, Listed())
         Main.Close()
@@ -59,10 +59,9 @@ Public Class ProgramTests
 
     <Fact>
     Public Sub LaunchMapsByNameAndListsOnlyControllersWithoutAWindow()
-        Controllers("Guitar Hero5 for PlayStation 3" & Rest, "Guitar Hero for PlayStation 3" & Rest, "Harmonix Guitar" & Rest)
+        Controllers(GH5 & Rest, GH & Rest, RB & Rest)
         Dim Windows = {Launch(), Launch(), Launch()}
-        Dim Mapped = From w In Windows Select GetType(Program.GuitarInterface).GetField("_Guitar", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(w).GetType().Name
-        Assert.Equal({"GuitarHero5", "GuitarHero", "RockBand"}, Mapped)
+        Assert.Equal({"GuitarHero5", "GuitarHero", "RockBand"}, From w In Windows Select Guitar(w).GetType().Name)
         Assert.Equal({False, False, True}, From w In Windows Select w.grbSolo.Visible)
         Assert.Equal({"All controllers in use."}, Listed())
         Assert.False(Main.btnLaunch.Enabled)
