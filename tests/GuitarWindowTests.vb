@@ -36,7 +36,7 @@ Public Class GuitarWindowTests
         Controllers(GH & Rest)
         Dim Window = Launch()
         Window.tsGuitar.Tone = New Tone With {.Note = 3, .Octave = 2}
-        ' Yellow (button 0), Green and Red: 4 + 1 + 2 semitones above C2 is G2, 784 at double rate.
+        ' Yellow (button 0), Green and Red: 4 + 1 + 2 semitones above C, octave 2, is G, 392 Hz.
         Controllers(GH & "  1110000000000  18000  0  32767")
         Assert.True(WaitFor(Function() Heard().Contains("play looping")))
         Assert.Equal("frequency 784", Heard().Last(Function(l) l.StartsWith("frequency")))

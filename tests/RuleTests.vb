@@ -12,10 +12,10 @@ Public Class RuleTests
         Controllers(RB & Rest)
         Dim Window = Launch()
         Window.tsSolo.Tone = New Tone With {.Note = 2, .Octave = 3}
-        ' Solo (button 6) and Green: B3 + 1 is C4, 1046 at double rate.
+        ' Solo (button 6) and Green: B, octave 3, + 1 is C, 523 Hz, 1046 at double rate.
         Controllers(RB & "  0100001000000  -1  0  32767")
         Assert.True(WaitFor(Function() Heard().Contains("frequency 1046")))
-        ' Solo let go, Red instead of Green: A1 + 2 is B1.
+        ' Solo let go, Red instead of Green: A, octave 1, + 2 is B, 123 Hz.
         Controllers(RB & "  0010000000000  -1  0  32767")
         Assert.True(WaitFor(Function() Heard().Last() = "frequency 246"))
     End Sub
