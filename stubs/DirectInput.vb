@@ -103,7 +103,7 @@ Namespace Global.Microsoft.DirectX.DirectInput
 
     Public Class Device
         Private ReadOnly InstanceGuid As Guid
-        Private State As New JoystickState
+        Private State As JoystickState
 
         Public Sub New(ByVal InstanceGuid As Guid)
             Me.InstanceGuid = InstanceGuid

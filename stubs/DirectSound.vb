@@ -86,10 +86,7 @@ Namespace Global.Microsoft.DirectX.DirectSound
         ''' <summary>
         ''' Playback rate in samples per second.
         ''' </summary>
-        Public Property Frequency() As Integer
-            Get
-                Return _Frequency
-            End Get
+        Public WriteOnly Property Frequency() As Integer
             Set(ByVal value As Integer)
                 If value <> _Frequency Then Report("frequency " & value)
                 _Frequency = value
@@ -99,10 +96,7 @@ Namespace Global.Microsoft.DirectX.DirectSound
         ''' <summary>
         ''' Hundredths of a decibel, 0 for full volume.
         ''' </summary>
-        Public Property Volume() As Integer
-            Get
-                Return _Volume
-            End Get
+        Public WriteOnly Property Volume() As Integer
             Set(ByVal value As Integer)
                 If value <> _Volume Then Report("volume " & value)
                 _Volume = value
