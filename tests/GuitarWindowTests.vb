@@ -54,6 +54,10 @@ Public Class GuitarWindowTests
         Assert.True(WaitFor(Function() Heard().Count(Function(l) l = "play looping") > 2))
         ' 110 Hz at 1 + 32767 / 65535.
         Assert.Contains("frequency 165", Heard())
+        ' The bar pressed down to 65535 doubles it.
+        Forget()
+        Controllers(GH & "  0000000000000  18000  65535  32767")
+        Assert.True(WaitFor(Function() Heard().Contains("frequency 220")))
     End Sub
 
     <Fact>

@@ -59,15 +59,13 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Public Sub WhammyBelowRestOrAbove32767RaisesNoEvent()
+    Public Sub WhammyBelowRestRaisesNoEvent()
         Controllers(RB & Rest)
         Dim Mapping = DirectCast(Guitar(Launch()), Program.GuitarMap.IGuitar)
         Dim Raised As New List(Of Decimal)
         AddHandler Mapping.Whammy, Sub(Percent) Raised.Add(Percent)
-        For Each Z In {32510, 32768}
-            Controllers(RB & "  0000000000000  -1  " & Z & "  32767")
-            Pump(0.1)
-        Next
+        Controllers(RB & "  0000000000000  -1  32510  32767")
+        Pump(0.1)
         Assert.Empty(Raised)
         Controllers(RB & "  0000000000000  -1  32511  32767")
         Assert.True(WaitFor(Function() Raised.Any()))

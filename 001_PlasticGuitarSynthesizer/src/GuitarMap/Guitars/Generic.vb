@@ -157,7 +157,7 @@ Namespace GuitarMap.Guitars
                 ._Whammy = .GuitarController.CurrentJoystickState.Z
                 Select Case ._Whammy
                     Case 0
-                    Case Is < .GetWhammyRest, Is > 32767
+                    Case Is < .GetWhammyRest, Is > .GetWhammyMax
                     Case Else
                         ' The reading over GetWhammyMax: 32767 over 65535 gives about 0.5.
                         RaiseEvent Whammy(New Decimal(._Whammy / .GetWhammyMax()))
