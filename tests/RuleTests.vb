@@ -12,9 +12,12 @@ Public Class RuleTests
         Controllers(RB & Rest)
         Dim Window = Launch()
         Window.tsSolo.Tone = New Tone With {.Note = 2, .Octave = 3}
+        ' A handler of the solo events reads SoloPressed, as the chord handler does.
+        Dim Solo = DirectCast(Guitar(Window), Program.GuitarMap.Guitars.RockBand), Held As Boolean
+        AddHandler Solo.WhileSoloPressed, Sub() Held = Solo.SoloPressed
         ' Solo (button 6) and Green: B, octave 3, + 1 is C, 523 Hz, 1046 at double rate.
         Controllers(RB & "  0100001000000  -1  0  32767")
-        Assert.True(WaitFor(Function() Heard().Contains("frequency 1046")))
+        Assert.True(WaitFor(Function() Heard().Contains("frequency 1046") AndAlso Held))
         ' Solo let go, Red instead of Green: A, octave 1, + 2 is B, 123 Hz.
         Controllers(RB & "  0010000000000  -1  0  32767")
         Assert.True(WaitFor(Function() Heard().Last() = "frequency 246"))

@@ -52,15 +52,17 @@ Namespace GuitarMap.Guitars
         Public ReadOnly Property SoloPressed() As Boolean
             Get
                 ' Reading this runs the tick logic, so reading it can raise the solo events
-                ' itself.
-                SoloTimer_Tick()
+                ' itself; read from within those events, it gives the state as it stands.
+                If Not InSoloTick Then SoloTimer_Tick()
                 Return _SoloPressed
             End Get
         End Property
 
         Private _SoloPressed As Boolean
+        Private InSoloTick As Boolean
 
         Private Sub SoloTimer_Tick() Handles MyBase.GuitarTimerTick
+            InSoloTick = True
             If Me.GuitarController.CurrentJoystickState.GetButtons()(6) = 0 Then
                 If _SoloPressed = True Then
                     _SoloPressed = False
@@ -73,6 +75,7 @@ Namespace GuitarMap.Guitars
                     RaiseEvent OnSoloPress()
                 End If
             End If
+            InSoloTick = False
         End Sub
 #End Region
 
