@@ -3,6 +3,7 @@ Imports PlasticGuitarSynthesizer.GuitarMap
 Imports Microsoft.DirectX.DirectInput
 Imports Microsoft.DirectX.DirectSound
 
+Imports System.Formats.Nrbf
 Imports System.IO
 Imports System.Linq.Enumerable
 Imports System.Runtime.Serialization.Formatters.Binary
@@ -152,11 +153,11 @@ Public Class GuitarInterface
             Save.Guitar = tsGuitar.Tone
             Save.Solo = tsSolo.Tone
 
-            Dim FileStream As New FileStream(SaveFile.FileName, IO.FileMode.OpenOrCreate, FileAccess.Write)
-            Dim Formatter As New BinaryFormatter
+            Using FileStream As New FileStream(SaveFile.FileName, IO.FileMode.OpenOrCreate, FileAccess.Write)
+                Dim Formatter As New BinaryFormatter
 
-            Formatter.Serialize(FileStream, Save)
-            FileStream.Close()
+                Formatter.Serialize(FileStream, Save)
+            End Using
         End If
     End Sub
 
@@ -169,16 +170,22 @@ Public Class GuitarInterface
         Dim DialogResult As DialogResult = LoadFile.ShowDialog
         If DialogResult = Windows.Forms.DialogResult.OK Then
             Dim Load As New Settings
-            Dim FileStream As New FileStream(LoadFile.FileName, IO.FileMode.Open, FileAccess.Read)
-            Dim Formatter As New BinaryFormatter
-
-            Load = Formatter.Deserialize(FileStream)
-            FileStream.Close()
+            Using FileStream As New FileStream(LoadFile.FileName, IO.FileMode.Open, FileAccess.Read)
+                ' Reads the records that the BinaryFormatter wrote, making none of the objects a
+                ' file may name: only the two tones' bytes are taken.
+                Dim Record As ClassRecord = NrbfDecoder.DecodeClassRecord(FileStream)
+                Load.Guitar = ReadTone(Record.GetClassRecord("Guitar"))
+                Load.Solo = ReadTone(Record.GetClassRecord("Solo"))
+            End Using
             tsGuitar.Tone = Load.Guitar
             tsSolo.Tone = Load.Solo
 
         End If
     End Sub
+
+    Private Function ReadTone(ByVal Record As ClassRecord) As GuitarControls.Tone
+        Return New GuitarControls.Tone With {.Note = Record.GetByte("Note"), .Octave = Record.GetByte("Octave")}
+    End Function
 
 #End Region
 
