@@ -49,9 +49,13 @@ Public Class Oscillator
 
         Next
 
-        ' The buffer is only recreated when its size changes.
+        ' The buffer is only recreated when its size changes, the old one stopped and released.
         If DSBD.BufferBytes <> nBufferSize Then
 
+            If DSB IsNot Nothing Then
+                DSB.Stop()
+                DSB.Dispose()
+            End If
             DSBD.BufferBytes = nBufferSize
             DSB = New Buffer(DSBD, DS)
 

@@ -3,6 +3,7 @@ Option Strict On
 Imports Microsoft.DirectX.DirectSound
 Imports DSBUFFERDESC = Microsoft.DirectX.DirectSound.BufferDescription
 Imports System.Timers
+Imports System.Runtime.CompilerServices
 
 ''' <summary>
 ''' Plays a looping DirectSound buffer; pitch comes from the buffer playback rate, not from
@@ -238,6 +239,7 @@ Public Class SoundMaker
 
 #Region "Playback Control"
 
+    <MethodImpl(MethodImplOptions.Synchronized)>
     Public Sub Start()
         _Playing = True
         AllocateTimer()
@@ -248,6 +250,7 @@ Public Class SoundMaker
         If T IsNot Nothing Then T.Start()
     End Sub
 
+    <MethodImpl(MethodImplOptions.Synchronized)>
     Public Sub [Stop]()
         ' Guard makes a second Stop, or a timer firing after a manual Stop, do nothing.
         If Playing Then
@@ -274,10 +277,12 @@ Public Class SoundMaker
     End Sub
 
     ''' <summary>
-    ''' Raised on a thread-pool thread, because no SynchronizingObject is set.
+    ''' Raised on a thread-pool thread, because no SynchronizingObject is set, so it takes turns
+    ''' with Start and Stop; a timer that a new Start has replaced stops nothing.
     ''' </summary>
+    <MethodImpl(MethodImplOptions.Synchronized)>
     Private Sub Timer_Elapsed(ByVal sender As Object, ByVal e As ElapsedEventArgs)
-        [Stop]()
+        If sender Is T Then [Stop]()
     End Sub
 
 #End Region
