@@ -87,12 +87,10 @@ Public Class GuitarInterface
             Case Button_Type.Green To Button_Type.Orange 'One of Guitar Hero's chord buttons
                 Dim ChordOffset As Integer = _
                 Sum( _
-                    ToArray( _
-                        From B As Button_Type In Guitar.GetButtons.Where( _
-                            Function(B As Button_Type) (B >= Button_Type.Green And B <= Button_Type.Orange) _
-                            )
-                        Select CInt(B) _
-                    ) _
+                    From B As Button_Type In Guitar.GetButtons.Where( _
+                        Function(B As Button_Type) (B >= Button_Type.Green And B <= Button_Type.Orange) _
+                        )
+                    Select CInt(B) _
                 )
 
                 If Guitar.GetType Is GetType(GuitarMap.Guitars.RockBand) AndAlso CType(Guitar, GuitarMap.Guitars.RockBand).SoloPressed Then       'RockBand Solo Button
@@ -147,8 +145,7 @@ Public Class GuitarInterface
         SaveFile.AddExtension = True
         SaveFile.DefaultExt = "syn"
 
-        Dim DialogResult As DialogResult = SaveFile.ShowDialog
-        If DialogResult = Windows.Forms.DialogResult.OK Then
+        If SaveFile.ShowDialog = Windows.Forms.DialogResult.OK Then
             Dim Save As New Settings
             Save.Guitar = tsGuitar.Tone
             Save.Solo = tsSolo.Tone
@@ -167,8 +164,7 @@ Public Class GuitarInterface
         LoadFile.AddExtension = True
         LoadFile.DefaultExt = "syn"
 
-        Dim DialogResult As DialogResult = LoadFile.ShowDialog
-        If DialogResult = Windows.Forms.DialogResult.OK Then
+        If LoadFile.ShowDialog = Windows.Forms.DialogResult.OK Then
             Dim Load As New Settings
             Using FileStream As New FileStream(LoadFile.FileName, IO.FileMode.Open, FileAccess.Read)
                 ' Reads the records that the BinaryFormatter wrote, making none of the objects a

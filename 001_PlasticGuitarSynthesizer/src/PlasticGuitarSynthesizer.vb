@@ -106,7 +106,7 @@ Partial Public Class PlasticGuitarSynthesizer
     End Sub
     Private Sub GuitarInterface_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
         For i = 0 To (InputDevices.Count - 1)
-            If InputDevices(i).GuitarInterface Is DirectCast(sender, GuitarInterface) Then
+            If InputDevices(i).GuitarInterface Is sender Then
                 ' Same copy-and-write-back as in btnLaunch_Click, here to clear GuitarInterface so
                 ' the controller shows again.
                 Dim id = InputDevices(i)

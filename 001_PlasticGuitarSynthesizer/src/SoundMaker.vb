@@ -207,10 +207,10 @@ Public Class SoundMaker
             Else
                 ' Sine samples here are only 0, 1, 0, -1, so only one sample in four is high.
                 If Math.Sin(phase) >= SquareWaveThreshold Then
-                    sourceValue = 0 + &H7FFF
+                    sourceValue = &H7FFF
                 Else
                     ' 32768 gives the bytes 00 80, which play as -32768.
-                    sourceValue = 0 + &H8000
+                    sourceValue = &H8000
                 End If
             End If
             ' A quarter cycle per sample gives 4 samples per wave, so the tone is a quarter of the

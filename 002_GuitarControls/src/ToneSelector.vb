@@ -20,7 +20,7 @@ Public Class ToneSelector
             Return CByte(nudOctave.Value)
         End Get
         Set(ByVal value As Byte)
-            nudOctave.Value = CInt(value)
+            nudOctave.Value = value
         End Set
     End Property
 

@@ -108,8 +108,6 @@ Namespace GuitarMap.Guitars
                         JoystickStrum = Strum_Position.Down
                     Case 27000
                         JoystickDPad = Strum_Position.Left
-                    Case Else
-                        Dim PointOfView As Integer = .GuitarController.CurrentJoystickState.GetPointOfView()(0)
                 End Select
 
                 RaiseEvent WhileDPadPressed(JoystickDPad)
@@ -160,7 +158,7 @@ Namespace GuitarMap.Guitars
                     Case Is < .GetWhammyRest, Is > .GetWhammyMax
                     Case Else
                         ' The reading over GetWhammyMax: 32767 over 65535 gives about 0.5.
-                        RaiseEvent Whammy(New Decimal(._Whammy / .GetWhammyMax()))
+                        RaiseEvent Whammy(._Whammy / .GetWhammyMax())
                 End Select
             End With
         End Sub
