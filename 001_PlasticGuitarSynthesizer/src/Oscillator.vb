@@ -4,7 +4,7 @@ Public Class Oscillator
 
     Private Const nSamples As Integer = 44100
     Private Const nBasicBufferSize As Integer = 4096
-    Private Const pi As Double = 3.14159265358979
+    Private Const pi As Double = Math.PI
 
     Private DS As Device
     Private DSB As Buffer
