@@ -57,7 +57,7 @@ Public Class GuitarInterface
 
 #Region "Component Stuff"
 
-    Private Sub PlasticGuitarSynthesizer_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub GuitarInterface_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If Guitar IsNot Nothing Then Guitar = Nothing
     End Sub
 

@@ -64,7 +64,7 @@ Partial Class ToneSelector
         Me.Label3.TabIndex = 17
         Me.Label3.Text = "Octave"
         '
-        'ToneSlider
+        'ToneSelector
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
@@ -72,7 +72,7 @@ Partial Class ToneSelector
         Me.Controls.Add(Me.nudOctave)
         Me.Controls.Add(Me.ddlNote)
         Me.Controls.Add(Me.Label1)
-        Me.Name = "ToneSlider"
+        Me.Name = "ToneSelector"
         Me.Size = New System.Drawing.Size(197, 26)
         CType(Me.nudOctave, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)

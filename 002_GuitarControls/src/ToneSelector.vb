@@ -41,7 +41,7 @@ Public Class ToneSelector
     ''' <summary>
     ''' Runs on each Load, resetting any Note or Octave set earlier to A, octave 1.
     ''' </summary>
-    Private Sub ToneSlider_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ToneSelector_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Item order defines Note values: 0 is A, 3 is C.
         ddlNote.Items.Clear()
         ddlNote.Items.Add("A")
